@@ -115,8 +115,9 @@ Public Class Form1
         FillTrays()
         If ComboBox2.Text <> "" Then FillPapers(ComboBox2.Text)
         If ComboBox2.Text <> "" Then FillRest(ComboBox2.Text)
-        ' LastPrinter is saved on every refresh so the next start reselects this printer.
-        My.Settings.LastPrinter = ComboBox2.Text
+        ' LastPrinter is saved on every refresh with a printer selected, so the next start
+        ' reselects this printer.
+        If ComboBox2.Text <> "" Then My.Settings.LastPrinter = ComboBox2.Text
         My.Settings.Save()
         Err.Clear()
     End Sub
