@@ -14,7 +14,7 @@ if ! command -v mono >/dev/null || ! command -v csharp >/dev/null || ! command -
 fi
 
 pgrep -x cupsd >/dev/null || cupsd
-for i in $(seq 1 30); do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
+for i in $(seq 1 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 1; done
 
 for queue in LaserJet:laserjet DeskJet:deskjet Dymo:dymo Epson:epson9; do
     lpadmin -p "${queue%%:*}" -E -v socket://localhost:9 -m "drv:///sample.drv/${queue##*:}.ppd"
