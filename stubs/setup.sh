@@ -13,6 +13,7 @@ if ! command -v mono >/dev/null || ! command -v csharp >/dev/null || ! command -
     apt-get install -y mono-complete xvfb cups imagemagick
 fi
 
+mkdir -p /run/cups/certs  # as Debian's init script does: a fresh /run lacks it and cupsd then fails
 pgrep -x cupsd >/dev/null || cupsd
 for i in $(seq 1 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 1; done
 
