@@ -13,8 +13,10 @@ if ! command -v mono >/dev/null || ! command -v csharp >/dev/null || ! command -
     apt-get install -y mono-complete xvfb cups imagemagick
 fi
 
-mkdir -p /run/cups/certs  # as Debian's init script does: a fresh /run lacks it and cupsd then fails
-pgrep -x cupsd >/dev/null || cupsd
+# cupsd fails to start where a fresh /run lacks its folder; Debian's init script makes it first.
+# Ask the scheduler itself whether it runs: a cupsd that has just ended can still be listed.
+mkdir -p /run/cups/certs
+lpstat -r 2>/dev/null | grep -q "is running" || cupsd
 for i in $(seq 1 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 1; done
 
 for queue in LaserJet:laserjet DeskJet:deskjet Dymo:dymo Epson:epson9; do
