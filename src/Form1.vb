@@ -799,7 +799,7 @@ Public Class Form1
         Dim nonsize As Integer = 0
         Err.Clear()
 
-        If NoSizing.Enabled Then
+        If NoSizing.Enabled And Trim(ComboBox2.Text) <> "" Then
             NoSizing.Enabled = False
             If NoSizing.Checked Then
                 nonsize = 1
