@@ -280,10 +280,10 @@ Public Class Form1
             If ComboBox1.SelectedIndex = 0 Then
                 ' PageScaling is stored as the zero-based list index itself: 0 None, 1 Fit to
                 ' Paper, 2 Shrink large pages.
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PageScaling", CInt(PageScaling.SelectedIndex))
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PageScaling", PageScaling.SelectedIndex)
 
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PageScaling", CInt(PageScaling.SelectedIndex))
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PageScaling", PageScaling.SelectedIndex)
 
             End If
             PageScaling.Enabled = True
@@ -309,10 +309,10 @@ Public Class Form1
                     value = 1
             End Select
             If ComboBox1.SelectedIndex = 0 Then
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Orientation", CInt(value))
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Orientation", value)
 
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Orientation", CInt(value))
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Orientation", value)
 
             End If
             Orientation.Enabled = True
@@ -341,10 +341,10 @@ Public Class Form1
                     value = 2
             End Select
             If ComboBox1.SelectedIndex = 0 Then
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PrintQuality", CInt(value))
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PrintQuality", value)
 
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PrintQuality", CInt(value))
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("PrintQuality", value)
 
             End If
             quality.Enabled = True
@@ -370,11 +370,11 @@ Public Class Form1
                     Value = 1
             End Select
             If ComboBox1.SelectedIndex = 0 Then
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Duplex", CInt(Value))
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Duplex", Value)
 
 
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Duplex", CInt(Value))
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Duplex", Value)
             End If
             Duplex.Enabled = True
         End If
@@ -396,10 +396,10 @@ Public Class Form1
                 Value = 1
             End If
             If ComboBox1.SelectedIndex = 0 Then
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Color", CInt(Value))
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Color", Value)
 
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Color", CInt(Value))
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("Color", Value)
 
             End If
             Color.Enabled = True
