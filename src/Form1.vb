@@ -134,7 +134,7 @@ Public Class Form1
     End Sub
     Private Sub FillRest(ByVal Printername As String)
         On Error Resume Next
-        Dim nosize As String
+        Dim autoRotate As String
         Dim Colours As String = ""
         Dim Duplexes As String = ""
         Dim Orientations As String = ""
@@ -142,7 +142,7 @@ Public Class Form1
         Dim scaling As String = ""
         Colours = ""
         scaling = ""
-        nosize = ""
+        autoRotate = ""
 
         ' Values are read as strings; a DWORD comes back as an Integer and converts to text such
         ' as "1", and a missing value or key leaves the variable empty so the defaults below are
@@ -153,20 +153,20 @@ Public Class Form1
             PrintQuality = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("PrintQuality")
             Orientations = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("Orientation")
             scaling = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("PageScaling")
-            nosize = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("AutoRotateCenter")
+            autoRotate = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("AutoRotateCenter")
         Else
             Colours = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("Color")
             Duplexes = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("Duplex")
             PrintQuality = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("PrintQuality")
             Orientations = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("Orientation")
             scaling = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("PageScaling")
-            nosize = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("AutoRotateCenter")
+            autoRotate = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, False).GetValue("AutoRotateCenter")
         End If
         ' Each value outside its allowed set is replaced by a default and written back, so later
         ' runs find a valid value. Defaults: AutoRotateCenter 0, PrintQuality 2, Duplex 1,
         ' PageScaling 0, Color 2, Orientation 1.
-        If nosize <> "1" And nosize <> "0" Then
-            nosize = "0"
+        If autoRotate <> "1" And autoRotate <> "0" Then
+            autoRotate = "0"
             If ComboBox1.SelectedIndex = 0 Then
                 Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & Printername, True).SetValue("AutoRotateCenter", 0)
             Else
@@ -224,7 +224,7 @@ Public Class Form1
         If Orientations = "2" Then Orientation.SelectedIndex = 1
         If Orientations = "1" Then Orientation.SelectedIndex = 0
 
-        If nosize = "0" Then
+        If autoRotate = "0" Then
             AutoRotateCenter.Checked = False
         Else
             AutoRotateCenter.Checked = True
@@ -409,7 +409,7 @@ Public Class Form1
 
     Private Sub FillPapers(ByVal Printername As String)
         On Error Resume Next
-        Dim objPaperSizeWithIndex As System.Drawing.Printing.PaperSize
+        Dim objPaperSize As System.Drawing.Printing.PaperSize
 
         Dim PSCnt As Integer
         Dim iA4 As Integer = -1
@@ -438,17 +438,17 @@ Public Class Form1
                     CurrPaper = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, False).GetValue("PaperSize", 9)
                 End If
 
-                For Each objPaperSizeWithIndex In PaperSizes
+                For Each objPaperSize In PaperSizes
                     ' Only paper sizes whose raw kind is below 69 are listed; custom or larger
                     ' kinds are never offered.
-                    If objPaperSizeWithIndex.RawKind < 69 Then
+                    If objPaperSize.RawKind < 69 Then
                         ' Each item reads "RawKind, PaperName", for example "9, A4"; the change
                         ' handler parses this format back.
-                        Papers.Items.Add(objPaperSizeWithIndex.RawKind & ", " & objPaperSizeWithIndex.PaperName.ToString)
-                        If CurrPaper = objPaperSizeWithIndex.RawKind Then
+                        Papers.Items.Add(objPaperSize.RawKind & ", " & objPaperSize.PaperName.ToString)
+                        If CurrPaper = objPaperSize.RawKind Then
                             SelectedPaper = PSCnt
                         End If
-                        If objPaperSizeWithIndex.RawKind = 9 Then
+                        If objPaperSize.RawKind = 9 Then
                             iA4 = PSCnt
                         End If
                         PSCnt = PSCnt + 1
@@ -796,39 +796,39 @@ Public Class Form1
 
     Private Sub NoSizing_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoSizing.CheckedChanged
         On Error Resume Next
-        Dim nonsize As Integer = 0
+        Dim nosizingValue As Integer = 0
         Err.Clear()
 
         If NoSizing.Enabled And Trim(ComboBox2.Text) <> "" Then
             NoSizing.Enabled = False
             If NoSizing.Checked Then
-                nonsize = 1
+                nosizingValue = 1
             Else
-                nonsize = 0
+                nosizingValue = 0
             End If
             ' NoSizing is written to the selected hive. Turning it off writes 0 to the other hive
             ' too, because FillTrays turns it on when either hive holds "1".
             If ComboBox1.SelectedIndex = 0 And Trim(ComboBox2.Text) <> "" Then
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nonsize)
-                If nonsize = 1 Then
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nosizingValue)
+                If nosizingValue = 1 Then
                     PlainHelper.RegistryRW_STR("HKCU\Software\Selravio\pdf\printer\" & Trim(ComboBox2.Text) & "\AutoRotateCenter", True) = 0
                     PlainHelper.RegistryRW_STR("HKCU\Software\Selravio\pdf\printer\" & Trim(ComboBox2.Text) & "\PageScaling", True) = 0
                 Else
-                    Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nonsize)
+                    Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nosizingValue)
                 End If
             Else
-                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nonsize)
-                If nonsize = 1 Then
+                Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nosizingValue)
+                If nosizingValue = 1 Then
                     PlainHelper.RegistryRW_STR("HKLM\Software\Selravio\pdf\printer\" & Trim(ComboBox2.Text) & "\AutoRotateCenter", True) = 0
                     PlainHelper.RegistryRW_STR("HKLM\Software\Selravio\pdf\printer\" & Trim(ComboBox2.Text) & "\PageScaling", True) = 0
                 Else
-                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nonsize)
+                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Selravio\pdf\printer\" & ComboBox2.Text, True).SetValue("NoSizing", nosizingValue)
                 End If
             End If
 
             ' Setting these controls raises their handlers, which write PageScaling 0 and
             ' AutoRotateCenter 0 to the selected hive.
-            If nonsize = 1 Then
+            If nosizingValue = 1 Then
                 PageScaling.SelectedIndex = 0
                 AutoRotateCenter.Checked = False
             End If
